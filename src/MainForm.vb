@@ -43,8 +43,8 @@ Partial Friend Class MainForm
 	End Sub
 
 	Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click
-		' x makes OnRead forward byte 5 of each input report to the TCP caller. It keeps this
-		' value until another read command changes it.
+		' x makes OnRead forward byte 5 of the next input report to the TCP caller, if one is
+		' waiting. OnRead resets it.
 		x = 1
 		BufferOut(5) = 3
 		Call hidWriteEx(VendorID, ProductID, BufferOut(0))
@@ -61,7 +61,11 @@ Partial Friend Class MainForm
         Dim asy As AsynchronousSocketListener
         asy = New AsynchronousSocketListener()
         AddHandler asy.leersens, AddressOf leerSensorP
-        asy.Main()
+        Try
+            asy.Main()
+        Catch ex As SocketException
+            ' The form's own listener already holds the port.
+        End Try
 
     End Sub
 
@@ -81,10 +85,10 @@ Partial Friend Class MainForm
 
         x = 0
         asy = New AsynchronousSocketListener()
-        ' Both events are raised from the socket receive callback, so their handlers run off the
-        ' UI thread.
-        AddHandler asy.leersens, AddressOf leerSensorP
-        AddHandler asy.leerrId, AddressOf leerRfidP
+        ' Both events are raised from the socket receive callback, so their handlers are passed
+        ' to the UI thread, where the buttons write to the same buffer.
+        AddHandler asy.leersens, Sub() Invoke(New System.Windows.Forms.MethodInvoker(AddressOf leerSensorP))
+        AddHandler asy.leerrId, Sub() Invoke(New System.Windows.Forms.MethodInvoker(AddressOf leerRfidP))
         asy.Main()
     End Sub
 
@@ -162,25 +166,27 @@ Partial Friend Class MainForm
 
         If (hidRead(pHandle, BufferIn(0))) Then
 
-            If x = 1 Then
+            ' hanndd is Nothing once the last command has been answered.
+            If x = 1 And AsynchronousSocketListener.hanndd IsNot Nothing Then
 
                 ' With Option Strict Off the byte becomes its decimal text. A value of 65 is sent
                 ' as the two ASCII bytes "6" and "5", not as one byte.
                 strs = BufferIn(5)
                 Dim byteData As Byte() = System.Text.Encoding.ASCII.GetBytes(strs)
 
-                ' hanndd is the connection of the last TCP command. SendCallback closes it and
-                ' sets allDone, so for commands 5 and 6 no new connection is accepted until the
-                ' device report arrives here.
+                ' hanndd is the connection of the last TCP command. SendCallback closes it, clears
+                ' it and sets allDone, so for commands 5 and 6 no new connection is accepted until
+                ' the device report arrives here.
                 AsynchronousSocketListener.hanndd.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.hanndd)
 
-            ElseIf x = 2 Then
+            ElseIf x = 2 And AsynchronousSocketListener.hanndd IsNot Nothing Then
 
                 strs = BufferIn(5)
                 Dim byteData As Byte() = System.Text.Encoding.ASCII.GetBytes(strs)
 
                 AsynchronousSocketListener.hanndd.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.hanndd)
             End If
+            x = 0
         End If
 
 
@@ -252,8 +258,8 @@ Partial Friend Class MainForm
             Try
                 While sw = True
 
-                    ' allDone is set only in SendCallback, after a reply has been sent and the
-                    ' connection closed, so this loop accepts one connection at a time. Reset
+                    ' allDone is set only once a connection has been answered or dropped, and
+                    ' closed, so this loop accepts one connection at a time. Reset
                     ' comes before BeginAccept so an earlier Set cannot release WaitOne early.
                     allDone.Reset()
                     listener.BeginAccept(New AsyncCallback(AddressOf AcceptCallback), listener)
@@ -273,7 +279,7 @@ Partial Friend Class MainForm
                 ' the first read.
                 handler.BeginReceive(state.buffer, 0, StateObject.BufferSize, 0, New AsyncCallback(AddressOf ReadCallback), state)
             Catch ex As Exception
-
+                allDone.Set()
             End Try
         End Sub
 
@@ -290,16 +296,21 @@ Partial Friend Class MainForm
             Dim state As StateObject = CType(ar.AsyncState, StateObject)
             Dim handler As Socket = state.workSocket
 
-            Dim bytesRead As Integer = handler.EndReceive(ar)
+            Dim bytesRead As Integer
+            Try
+                bytesRead = handler.EndReceive(ar)
+            Catch ex As SocketException
+                ' A reset connection is closed below like one that sent nothing.
+            End Try
             If bytesRead > 0 Then
                 state.sb.Append(Encoding.ASCII.GetString(state.buffer, 0, bytesRead))
                 content = state.sb.ToString
 
                 Console.WriteLine("CONTENIDO : " + content)
-                ' Convert.ToInt32 accepts surrounding white space, so "3" followed by CR LF gives
-                ' 3. Other text throws here. A number outside 1 to 6 matches no case, sends
-                ' nothing and leaves the connection open with the accept loop waiting.
-                Dim i As Integer = Convert.ToInt32(content)
+                ' TryParse accepts surrounding white space, so "3" followed by CR LF gives 3.
+                ' Other text gives 0, and like a number outside 1 to 6 is closed with no answer.
+                Dim i As Integer
+                Integer.TryParse(content, i)
 
 
                 Dim itptr As New Interpreter()
@@ -332,8 +343,13 @@ Partial Friend Class MainForm
                         RaiseEvent leerrId()
                     Case 6
                         RaiseEvent leersens()
+                    Case Else
+                        Send(handler, result)
                 End Select
 
+            Else
+                handler.Close()
+                allDone.Set()
             End If
         End Sub
 
@@ -349,9 +365,14 @@ Partial Friend Class MainForm
         ''' </summary>
         Public Shared Sub SendCallback(ByVal ar As IAsyncResult)
             Dim handler As Socket = CType(ar.AsyncState, Socket)
-            Dim bytesSent As Integer = handler.EndSend(ar)
-            handler.Shutdown(SocketShutdown.Both)
+            Try
+                Dim bytesSent As Integer = handler.EndSend(ar)
+                handler.Shutdown(SocketShutdown.Both)
+            Catch ex As SocketException
+                ' The caller has reset the connection.
+            End Try
             handler.Close()
+            hanndd = Nothing
             allDone.Set()
         End Sub
 

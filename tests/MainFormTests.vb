@@ -77,6 +77,8 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub ButtonsWriteTheirCodes()
+        ' Button1 starts a second listener on the port that the form already serves.
+        Assert.Empty(Written(Sub() Press(form.Button1)))
         Assert.Equal({Report(0)}, Written(Sub() Press(form.Command1)))
         Assert.Equal({Report(1)}, Written(Sub() Press(form.Command2)))
         Assert.Equal({Report(2)}, Written(Sub() Press(form.Command3)))
@@ -86,15 +88,20 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub NumberOutsideOneToSixWaitsForTheNextDeviceReport()
-        Using client As New TcpClient("127.0.0.1", 65454)
-            client.ReceiveTimeout = 5000
-            Assert.Empty(Written(Sub()
-                                     client.GetStream().Write(Encoding.ASCII.GetBytes("7"), 0, 1)
-                                     Assert.False(client.Client.Poll(1000000, SelectMode.SelectRead))
-                                 End Sub))
-            Assert.Equal({Report(3)}, Written(Sub() Press(form.Command5)))
-            Assert.Equal("65", New StreamReader(client.GetStream()).ReadToEnd())
+    Public Sub OtherInputIsClosedWithNoAnswerAndTheServiceGoesOn()
+        Assert.Empty(Written(Sub() Assert.Equal("", Send("7"))))
+        Assert.Empty(Written(Sub() Assert.Equal("", Send("abc"))))
+        Using sendsNothing As New TcpClient("127.0.0.1", 65454)
+        End Using
+        Using reset As New TcpClient("127.0.0.1", 65454)
+            reset.LingerState = New LingerOption(True, 0)
+            reset.Client.Close()
+        End Using
+        ' A read command whose caller resets before the form, held busy here, answers it.
+        form.BeginInvoke(New Action(Sub() Thread.Sleep(500)))
+        Using reset As New TcpClient("127.0.0.1", 65454)
+            reset.LingerState = New LingerOption(True, 0)
+            reset.GetStream().Write(Encoding.ASCII.GetBytes("5"), 0, 1)
         End Using
         Assert.Equal("", Send("1"))
     End Sub
