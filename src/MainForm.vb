@@ -166,7 +166,6 @@ Partial Friend Class MainForm
 
         If (hidRead(pHandle, BufferIn(0))) Then
 
-            ' hanndd is Nothing once the last command has been answered.
             If x = 1 And AsynchronousSocketListener.hanndd IsNot Nothing Then
 
                 ' With Option Strict Off the byte becomes its decimal text. A value of 65 is sent
@@ -259,8 +258,8 @@ Partial Friend Class MainForm
                 While sw = True
 
                     ' allDone is set only once a connection has been answered or dropped, and
-                    ' closed, so this loop accepts one connection at a time. Reset
-                    ' comes before BeginAccept so an earlier Set cannot release WaitOne early.
+                    ' closed, so this loop accepts one connection at a time. Reset comes before
+                    ' BeginAccept so an earlier Set cannot release WaitOne early.
                     allDone.Reset()
                     listener.BeginAccept(New AsyncCallback(AddressOf AcceptCallback), listener)
                     allDone.WaitOne()
