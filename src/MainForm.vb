@@ -166,24 +166,24 @@ Partial Friend Class MainForm
 
         If (hidRead(pHandle, BufferIn(0))) Then
 
-            If x = 1 And AsynchronousSocketListener.hanndd IsNot Nothing Then
+            If x = 1 And AsynchronousSocketListener.lastHandler IsNot Nothing Then
 
                 ' With Option Strict Off the byte becomes its decimal text. A value of 65 is sent
                 ' as the two ASCII bytes "6" and "5", not as one byte.
                 strs = BufferIn(5)
                 Dim byteData As Byte() = System.Text.Encoding.ASCII.GetBytes(strs)
 
-                ' hanndd is the connection of the last TCP command. SendCallback closes it, clears
-                ' it and sets allDone, so for commands 5 and 6 no new connection is accepted until
-                ' the device report arrives here.
-                AsynchronousSocketListener.hanndd.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.hanndd)
+                ' lastHandler is the connection of the last TCP command. SendCallback closes it,
+                ' clears it and sets allDone, so for commands 5 and 6 no new connection is accepted
+                ' until the device report arrives here.
+                AsynchronousSocketListener.lastHandler.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.lastHandler)
 
-            ElseIf x = 2 And AsynchronousSocketListener.hanndd IsNot Nothing Then
+            ElseIf x = 2 And AsynchronousSocketListener.lastHandler IsNot Nothing Then
 
                 strs = BufferIn(5)
                 Dim byteData As Byte() = System.Text.Encoding.ASCII.GetBytes(strs)
 
-                AsynchronousSocketListener.hanndd.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.hanndd)
+                AsynchronousSocketListener.lastHandler.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.lastHandler)
             End If
             x = 0
         End If
@@ -230,10 +230,10 @@ Partial Friend Class MainForm
         Dim listener As Socket
         Dim sw As Boolean
         ''' <summary>
-        ''' hanndd is shared so OnRead can reply on the connection of the last command. allDone is
-        ''' shared by every listener instance.
+        ''' lastHandler is shared so OnRead can reply on the connection of the last command.
+        ''' allDone is shared by every listener instance.
         ''' </summary>
-        Public Shared hanndd As Socket
+        Public Shared lastHandler As Socket
         Public Shared allDone As New ManualResetEvent(False)
         Public Sub New()
         End Sub
@@ -315,7 +315,7 @@ Partial Friend Class MainForm
                 Dim itptr As New Interpreter()
                 Dim result As String = ""
                 ' Set before the events are raised so OnRead replies to this connection.
-                hanndd = handler
+                lastHandler = handler
                 Select Case i
                     Case 1
                         BufferOut(5) = 0
@@ -337,7 +337,7 @@ Partial Friend Class MainForm
                         Call hidWriteEx(VendorID, ProductID, BufferOut(0))
                         Send(handler, result)
                     Case 5
-                        ' No Send here. OnRead answers on hanndd with byte 5 of the next input
+                        ' No Send here. OnRead answers on lastHandler with byte 5 of the next input
                         ' report.
                         RaiseEvent leerrId()
                     Case 6
@@ -371,7 +371,7 @@ Partial Friend Class MainForm
                 ' The caller has reset the connection.
             End Try
             handler.Close()
-            hanndd = Nothing
+            lastHandler = Nothing
             allDone.Set()
         End Sub
 
@@ -387,10 +387,10 @@ Partial Friend Class MainForm
             Catch ex As Exception
 
             End Try
-            ' Each close has its own Try, so a failure such as hanndd being Nothing before any
-            ' command does not skip the rest.
+            ' Each close has its own Try, so a failure such as lastHandler being Nothing before
+            ' any command does not skip the rest.
             Try
-                hanndd.Close()
+                lastHandler.Close()
             Catch ex As Exception
 
             End Try
