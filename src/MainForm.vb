@@ -9,7 +9,7 @@ Partial Friend Class MainForm
 	Inherits System.Windows.Forms.Form
 
 	'USB Vendor and Product Identifiers. Set these to your USB device's values.
-	Private x As Short
+	Private pendingRead As Short
 
 	Private Const VendorID As Short = 6017
 	Private Const ProductID As Short = 2000
@@ -43,15 +43,15 @@ Partial Friend Class MainForm
 	End Sub
 
 	Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click
-		' x makes OnRead forward byte 5 of the next input report to the TCP caller, if one is
-		' waiting. OnRead resets it.
-		x = 1
+		' pendingRead makes OnRead forward byte 5 of the next input report to the TCP caller, if
+		' one is waiting. OnRead resets it.
+		pendingRead = 1
 		BufferOut(5) = 3
 		Call hidWriteEx(VendorID, ProductID, BufferOut(0))
 	End Sub
 
 	Private Sub Command6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
-		x = 2
+		pendingRead = 2
 		BufferOut(5) = 4
 		Call hidWriteEx(VendorID, ProductID, BufferOut(0))
 	End Sub
@@ -83,7 +83,7 @@ Partial Friend Class MainForm
 
 
 
-        x = 0
+        pendingRead = 0
         asy = New AsynchronousSocketListener()
         ' Both events are raised from the socket receive callback, so their handlers are passed
         ' to the UI thread, where the buttons write to the same buffer.
@@ -93,12 +93,12 @@ Partial Friend Class MainForm
     End Sub
 
     Private Sub leerRfidP()
-        x = 1
+        pendingRead = 1
         BufferOut(5) = 3
         Call hidWriteEx(VendorID, ProductID, BufferOut(0))
     End Sub
     Private Sub leerSensorP()
-        x = 2
+        pendingRead = 2
         BufferOut(5) = 4
         Call hidWriteEx(VendorID, ProductID, BufferOut(0))
     End Sub
@@ -166,7 +166,7 @@ Partial Friend Class MainForm
 
         If (hidRead(pHandle, BufferIn(0))) Then
 
-            If x = 1 And AsynchronousSocketListener.lastHandler IsNot Nothing Then
+            If pendingRead = 1 And AsynchronousSocketListener.lastHandler IsNot Nothing Then
 
                 ' With Option Strict Off the byte becomes its decimal text. A value of 65 is sent
                 ' as the two ASCII bytes "6" and "5", not as one byte.
@@ -178,14 +178,14 @@ Partial Friend Class MainForm
                 ' until the device report arrives here.
                 AsynchronousSocketListener.lastHandler.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.lastHandler)
 
-            ElseIf x = 2 And AsynchronousSocketListener.lastHandler IsNot Nothing Then
+            ElseIf pendingRead = 2 And AsynchronousSocketListener.lastHandler IsNot Nothing Then
 
                 strs = BufferIn(5)
                 Dim byteData As Byte() = System.Text.Encoding.ASCII.GetBytes(strs)
 
                 AsynchronousSocketListener.lastHandler.BeginSend(byteData, 0, byteData.Length, 0, New AsyncCallback(AddressOf AsynchronousSocketListener.SendCallback), AsynchronousSocketListener.lastHandler)
             End If
-            x = 0
+            pendingRead = 0
         End If
 
 
