@@ -88,7 +88,7 @@ Partial Friend Class MainForm
         ' Both events are raised from the socket receive callback, so their handlers are passed
         ' to the UI thread, where the buttons write to the same buffer.
         AddHandler asy.leersens, Sub() Invoke(New System.Windows.Forms.MethodInvoker(AddressOf leerSensorP))
-        AddHandler asy.leerrId, Sub() Invoke(New System.Windows.Forms.MethodInvoker(AddressOf leerRfidP))
+        AddHandler asy.leerId, Sub() Invoke(New System.Windows.Forms.MethodInvoker(AddressOf leerRfidP))
         asy.Main()
     End Sub
 
@@ -224,7 +224,7 @@ Partial Friend Class MainForm
         Public Delegate Sub leerRFID()
         Public Delegate Sub leerSensor()
 
-        Public Event leerrId As leerRFID
+        Public Event leerId As leerRFID
         Public Event leersens As leerSensor
 
         Dim listener As Socket
@@ -339,7 +339,7 @@ Partial Friend Class MainForm
                     Case 5
                         ' No Send here. OnRead answers on lastHandler with byte 5 of the next input
                         ' report.
-                        RaiseEvent leerrId()
+                        RaiseEvent leerId()
                     Case 6
                         RaiseEvent leersens()
                     Case Else
