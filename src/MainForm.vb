@@ -228,7 +228,7 @@ Partial Friend Class MainForm
         Public Event leersens As leerSensor
 
         Dim listener As Socket
-        Dim sw As Boolean
+        Dim listening As Boolean
         ''' <summary>
         ''' lastHandler is shared so OnRead can reply on the connection of the last command.
         ''' allDone is shared by every listener instance.
@@ -241,7 +241,7 @@ Partial Friend Class MainForm
 
         Public Sub Main()
             Dim bytes(1023) As Byte
-            sw = True
+            listening = True
             Dim ipAddress As System.Net.IPAddress = System.Net.IPAddress.Parse("127.0.0.1")
             Dim localEndPoint As New IPEndPoint(ipAddress, 65454)
             Console.WriteLine(ipAddress)
@@ -255,7 +255,7 @@ Partial Friend Class MainForm
         End Sub
         Public Sub accion()
             Try
-                While sw = True
+                While listening = True
 
                     ' allDone is set only once a connection has been answered or dropped, and
                     ' closed, so this loop accepts one connection at a time. Reset comes before
@@ -376,7 +376,7 @@ Partial Friend Class MainForm
         End Sub
 
         Public Sub closeConex()
-            sw = 0
+            listening = False
             Try
                 allDone.Close()
             Catch ex As Exception
