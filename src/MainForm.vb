@@ -240,7 +240,6 @@ Partial Friend Class MainForm
         ' Main Thread
 
         Public Sub Main()
-            Dim bytes(1023) As Byte
             listening = True
             Dim ipAddress As System.Net.IPAddress = System.Net.IPAddress.Parse("127.0.0.1")
             Dim localEndPoint As New IPEndPoint(ipAddress, 65454)
@@ -284,11 +283,8 @@ Partial Friend Class MainForm
 
         Public Sub ReadCallback(ByVal ar As IAsyncResult)
 
-            ' These locals hide the form's buffers, so each TCP command writes a fresh zeroed
-            ' report with only byte 5 set.
-            Dim BufferInSize As Short = 8
-            Dim BufferIn(BufferInSize) As Byte
-            Dim BufferOutSize As Short = 8
+            ' This local hides the form's buffer, so each TCP command writes a fresh zeroed report
+            ' with only byte 5 set.
             Dim BufferOut(BufferOutSize) As Byte
 
             Dim content As String = String.Empty
@@ -312,7 +308,6 @@ Partial Friend Class MainForm
                 Integer.TryParse(content, i)
 
 
-                Dim itptr As New Interpreter()
                 Dim result As String = ""
                 ' Set before the events are raised so OnRead replies to this connection.
                 lastHandler = handler
@@ -365,7 +360,7 @@ Partial Friend Class MainForm
         Public Shared Sub SendCallback(ByVal ar As IAsyncResult)
             Dim handler As Socket = CType(ar.AsyncState, Socket)
             Try
-                Dim bytesSent As Integer = handler.EndSend(ar)
+                handler.EndSend(ar)
                 handler.Shutdown(SocketShutdown.Both)
             Catch ex As SocketException
                 ' The caller has reset the connection.
